@@ -18,6 +18,19 @@ Public Class Game
 	Dim position As New Vector2()
 	Dim position2 As New Vector2()
 
+	Public Sub New()
+		graphics = New GraphicsDeviceManager(Me)
+		Content.RootDirectory = "Content"
+	End Sub
+
+	Protected Overrides Sub LoadContent()
+		SpriteBatch = New SpriteBatch(GraphicsDevice)
+		rocket = Content.Load(Of Texture2D)("rocket")
+		font = Content.Load(Of SpriteFont)("font")
+		position = New Vector2(200, 240)
+		position2 = New Vector2(600, 240)
+	End Sub
+
 	''' <summary>
 	''' Allows the game to perform any initialization it needs to before starting to run.
 	''' This is where it can query for any required services and load any non-graphic

@@ -1,0 +1,5 @@
+Module Program
+	Sub Main()
+		Call New Game().Run()
+	End Sub
+End Module

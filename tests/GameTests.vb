@@ -1,0 +1,25 @@
+Public Class GameTests
+	Const Flags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+	Shared Function GetValue(game As Game, name As String) As Object
+		Return GetType(Game).GetField(name, Flags).GetValue(game)
+	End Function
+
+	Shared Sub SetValue(game As Game, name As String, value As Object)
+		GetType(Game).GetField(name, Flags).SetValue(game, value)
+	End Sub
+
+	<Fact>
+	Sub RunsOneFrame()
+		Using game As New Game()
+			game.RunOneFrame()
+			Assert.NotNull(GetValue(game, "rocket"))
+			Assert.NotNull(GetValue(game, "font"))
+		End Using
+	End Sub
+
+	<Fact>
+	Sub RotateAroundTurnsClockwiseOnScreen()
+		Assert.InRange(Vector2.Distance(New Vector2(1, 2), Game.RotateAround(New Vector2(2, 1), New Vector2(1, 1), MathHelper.PiOver2)), 0, 0.0001F)
+	End Sub
+End Class
