@@ -105,6 +105,16 @@ Public Class Game
 	Dim r As List(Of Vector2)
 	Dim r2 As List(Of Vector2)
 
+	Protected Overrides Sub Update(ByVal gameTime As GameTime)
+		Dim state As KeyboardState = Keyboard.GetState()
+		If state.IsKeyDown(Keys.Left) Then rotation -= 0.05F
+		If state.IsKeyDown(Keys.Right) Then rotation += 0.05F
+		If state.IsKeyDown(Keys.Up) Then Move(3)
+		If state.IsKeyDown(Keys.Down) Then Move(-3)
+
+		MyBase.Update(gameTime)
+	End Sub
+
 	Dim msg As String
 	Dim msg2 As String
 	''' <summary>

@@ -22,4 +22,19 @@ Public Class GameTests
 	Sub RotateAroundTurnsClockwiseOnScreen()
 		Assert.InRange(Vector2.Distance(New Vector2(1, 2), Game.RotateAround(New Vector2(2, 1), New Vector2(1, 1), MathHelper.PiOver2)), 0, 0.0001F)
 	End Sub
+
+	<Fact>
+	Sub MoveGoesAlongHeadingAndStopsOnlyForwardAtEdges()
+		Using game As New Game()
+			game.RunOneFrame()
+			Dim move = GetType(Game).GetMethod("Move", Flags)
+			move.Invoke(game, {3.0F})
+			Assert.Equal(New Vector2(203, 240), GetValue(game, "position"))
+			SetValue(game, "position", New Vector2(740, 240))
+			move.Invoke(game, {3.0F})
+			Assert.Equal(New Vector2(740, 240), GetValue(game, "position"))
+			move.Invoke(game, {-3.0F})
+			Assert.Equal(New Vector2(737, 240), GetValue(game, "position"))
+		End Using
+	End Sub
 End Class
