@@ -105,6 +105,22 @@ Public Class Game
 	Dim r As List(Of Vector2)
 	Dim r2 As List(Of Vector2)
 
+	''' <summary>
+	''' True when the convex polygons a and b, corners in order, overlap: no edge normal of either
+	''' separates them.
+	''' </summary>
+	Public Shared Function Collide(a As List(Of Vector2), b As List(Of Vector2)) As Boolean
+		For Each polygon In {a, b}
+			For i = 0 To polygon.Count - 1
+				Dim edge As Vector2 = polygon((i + 1) Mod polygon.Count) - polygon(i)
+				Dim normal As New Vector2(-edge.Y, edge.X)
+				If a.Max(Function(p) Vector2.Dot(p, normal)) < b.Min(Function(p) Vector2.Dot(p, normal)) OrElse
+					b.Max(Function(p) Vector2.Dot(p, normal)) < a.Min(Function(p) Vector2.Dot(p, normal)) Then Return False
+			Next
+		Next
+		Return True
+	End Function
+
 	Protected Overrides Sub Update(ByVal gameTime As GameTime)
 		Dim state As KeyboardState = Keyboard.GetState()
 		If state.IsKeyDown(Keys.Left) Then rotation -= 0.05F
@@ -112,6 +128,18 @@ Public Class Game
 		If state.IsKeyDown(Keys.Up) Then Move(3)
 		If state.IsKeyDown(Keys.Down) Then Move(-3)
 
+		origin = New Vector2(CSng(rocket.Width / 2), CSng(rocket.Height / 2))
+		leftTop = -origin
+		rightTop = New Vector2(origin.X, -origin.Y)
+		rightBottom = origin
+		leftBottom = New Vector2(-origin.X, origin.Y)
+		r = New List(Of Vector2)
+		r2 = New List(Of Vector2)
+		For Each corner In {leftTop, rightTop, rightBottom, leftBottom}
+			r.Add(RotateAround(position + corner, position, rotation))
+			r2.Add(position2 + corner)
+		Next
+		msg = Collide(r, r2).ToString
 		MyBase.Update(gameTime)
 	End Sub
 

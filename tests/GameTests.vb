@@ -37,4 +37,18 @@ Public Class GameTests
 			Assert.Equal(New Vector2(737, 240), GetValue(game, "position"))
 		End Using
 	End Sub
+
+	<Fact>
+	Sub ShowsWhetherRocketsCollide()
+		Using game As New Game()
+			game.RunOneFrame()
+			' The other rocket stays at (600, 240); the turned one's bounding box overlaps it, the rocket doesn't.
+			For Each placing In {(200, 240, 0F, "False"), (560, 240, 0F, "True"), (540, 284, MathHelper.PiOver4, "False")}
+				SetValue(game, "position", New Vector2(placing.Item1, placing.Item2))
+				SetValue(game, "rotation", placing.Item3)
+				game.RunOneFrame()
+				Assert.Equal(placing.Item4, CStr(GetValue(game, "msg")))
+			Next
+		End Using
+	End Sub
 End Class
