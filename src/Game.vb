@@ -54,21 +54,21 @@ Public Class Game
 
 	Private Sub Move(ByVal speed_ As Single)
 		' And evaluates both sides, so rocket must be loaded even when speed_ is zero or negative.
-		' Each edge test blocks only forward motion, so a negative speed can still back the rocket
-		' away from an edge.
-		If (speed_ > 0) And (position.X + rocket.Width >= GraphicsDevice.Viewport.Width) Then
+		' Each edge test blocks only forward motion toward that edge, so the rocket can still leave an
+		' edge by turning away from it or by backing off with a negative speed.
+		If (speed_ > 0) And (Math.Cos(rotation) > 0) And (position.X + rocket.Width >= GraphicsDevice.Viewport.Width) Then
 			Return
 		End If
 
-		If (speed_ > 0) And (position.Y + rocket.Height >= GraphicsDevice.Viewport.Height) Then
+		If (speed_ > 0) And (Math.Sin(rotation) > 0) And (position.Y + rocket.Height >= GraphicsDevice.Viewport.Height) Then
 			Return
 		End If
 
-		If (speed_ > 0) And (position.X - rocket.Width <= 0) Then
+		If (speed_ > 0) And (Math.Cos(rotation) < 0) And (position.X - rocket.Width <= 0) Then
 			Return
 		End If
 
-		If (speed_ > 0) And (position.Y - rocket.Height <= 0) Then
+		If (speed_ > 0) And (Math.Sin(rotation) < 0) And (position.Y - rocket.Height <= 0) Then
 			Return
 		End If
 

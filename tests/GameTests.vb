@@ -35,6 +35,9 @@ Public Class GameTests
 			Assert.Equal(New Vector2(740, 240), GetValue(game, "position"))
 			move.Invoke(game, {-3.0F})
 			Assert.Equal(New Vector2(737, 240), GetValue(game, "position"))
+			SetValue(game, "rotation", MathHelper.Pi)
+			move.Invoke(game, {3.0F})
+			Assert.Equal(New Vector2(734, 240), GetValue(game, "position"))
 		End Using
 	End Sub
 
