@@ -74,11 +74,11 @@ Public Class Game
 
 		' Rotation is in radians with 0 pointing right; rotation 0 and speed 3 moves position by
 		' (3, 0).
-		Dim moveDirrection As New Vector2(CSng(Math.Cos(rotation)), CSng(Math.Sin(rotation)))
-		moveDirrection.Normalize()
+		Dim moveDirection As New Vector2(CSng(Math.Cos(rotation)), CSng(Math.Sin(rotation)))
+		moveDirection.Normalize()
 
 
-		position += moveDirrection * speed_
+		position += moveDirection * speed_
 	End Sub
 	Dim dummyTexture As Texture2D
 	Dim font As SpriteFont
