@@ -97,9 +97,7 @@ Public Class Game
 		Dim delta As Vector2 = source - target
 		Dim newX As Single = CSng(((delta.X) * Math.Cos(radians) - delta.Y * Math.Sin(radians)))
 		Dim newY As Single = CSng(((delta.X) * Math.Sin(radians) + delta.Y * Math.Cos(radians)))
-		Dim tmp As Vector2 = target
-		Dim tmp2 As New Vector2(newX, newY)
-		Return tmp + tmp2
+		Return target + New Vector2(newX, newY)
 	End Function
 
 	Dim r As List(Of Vector2)
